@@ -284,9 +284,10 @@ Public Class Form1
         ofd.Multiselect = False
         ofd.Filter = "XML Results (*.xml)|*.xml"
 
+        ofd.FileName = ""
         ofd.ShowDialog()
 
-        ' FileName stays empty when the dialog is cancelled before any file was chosen.
+        ' FileName stays empty when the dialog is cancelled.
         If ofd.FileName = "" Then Exit Sub
 
         readFile()
