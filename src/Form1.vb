@@ -148,6 +148,7 @@ Public Class Form1
 
         ' Fill in treeview
         tvUpgrades.Nodes.Clear()
+        If fileUpgradeSection = "" Then Exit Sub
         sect = 0
 
         Dim man As String = My.Computer.FileSystem.ReadAllText(fileUpgradeSection)
@@ -198,24 +199,28 @@ Public Class Form1
             tempCode += hexCode.Substring(b, 2)
         Next
 
-        ' A code whose top byte is 80 or higher parses as a negative Int64. Its binary form still
-        ' has exactly 64 digits, so the padding below only matters for smaller values.
-        Dim upgradeCodes As String = Convert.ToString(Convert.ToInt64(tempCode, 16), 2)
-        If upgradeCodes.Length < 64 Then upgradeCodes = New String("0", 64 - upgradeCodes.Length) & upgradeCodes
+        Try
+            ' A code whose top byte is 80 or higher parses as a negative Int64. Its binary form still
+            ' has exactly 64 digits, so the padding below only matters for smaller values.
+            Dim upgradeCodes As String = Convert.ToString(Convert.ToInt64(tempCode, 16), 2)
+            If upgradeCodes.Length < 64 Then upgradeCodes = New String("0", 64 - upgradeCodes.Length) & upgradeCodes
 
-        ' Bits are taken from the low end of the 64-bit string, one field per upgrade type, in
-        ' tree order. Reordering or merging type nodes shifts every later field.
-        Dim i As Integer = 64
-        ' Scan Upgrades
-        For Each n As TreeNode In tvUpgrades.Nodes
-            ' The field width is the number of binary digits in (level count - 1). With 3 levels
-            ' that is 2 ("10"), so 2 bits are used. With 1 level it is 0 ("0"), which still uses 1
-            ' bit.
-            i -= Convert.ToString(n.Nodes.Count - 1, 2).Length
-            ' The field value is the index of the chosen level under this type, so index 0 is the
-            ' first UpgradeLevel listed in the ini.
-            n.Nodes(Convert.ToInt32(upgradeCodes.Substring(i, Convert.ToString(n.Nodes.Count - 1, 2).Length), 2)).ForeColor = Drawing.Color.Red
-        Next
+            ' Bits are taken from the low end of the 64-bit string, one field per upgrade type, in
+            ' tree order. Reordering or merging type nodes shifts every later field.
+            Dim i As Integer = 64
+            ' Scan Upgrades
+            For Each n As TreeNode In tvUpgrades.Nodes
+                ' The field width is the number of binary digits in (level count - 1). With 3 levels
+                ' that is 2 ("10"), so 2 bits are used. With 1 level it is 0 ("0"), which still uses 1
+                ' bit.
+                i -= Convert.ToString(n.Nodes.Count - 1, 2).Length
+                ' The field value is the index of the chosen level under this type, so index 0 is the
+                ' first UpgradeLevel listed in the ini.
+                n.Nodes(Convert.ToInt32(upgradeCodes.Substring(i, Convert.ToString(n.Nodes.Count - 1, 2).Length), 2)).ForeColor = Drawing.Color.Red
+            Next
+        Catch ex As Exception
+
+        End Try
 
         tvUpgrades.ExpandAll()
 
@@ -256,9 +261,6 @@ Public Class Form1
             tempCode += hexCode.Substring(b, 2)
         Next
 
-        Dim upgradeCodes As String = Convert.ToString(Convert.ToInt64(tempCode, 16), 2)
-        If upgradeCodes.Length < 64 Then upgradeCodes = New String("0", 64 - upgradeCodes.Length) & upgradeCodes
-
         Dim i As Integer = 64
         ' All levels are reset to black first so that only the current code's choices stay red.
         For Each n As TreeNode In tvUpgrades.Nodes
@@ -269,6 +271,9 @@ Public Class Form1
 
         ' Scan Upgrades
         Try
+            Dim upgradeCodes As String = Convert.ToString(Convert.ToInt64(tempCode, 16), 2)
+            If upgradeCodes.Length < 64 Then upgradeCodes = New String("0", 64 - upgradeCodes.Length) & upgradeCodes
+
             For Each n As TreeNode In tvUpgrades.Nodes
                 i -= Convert.ToString(n.Nodes.Count - 1, 2).Length
                 n.Nodes(Convert.ToInt32(upgradeCodes.Substring(i, Convert.ToString(n.Nodes.Count - 1, 2).Length), 2)).ForeColor = Drawing.Color.Red
@@ -364,15 +369,15 @@ Public Class Form1
                 ' Only the first VehFile and UpgradeCode after the selected driver's <Name> line
                 ' are used. The scan stops at the UpgradeCode.
                 If line.Contains("VehFile") Then
-                    vehFile = line.Replace("<VehFile>", "").Replace("</VehFile>", "")
+                    vehFile = line.Replace("<VehFile>", "").Replace("</VehFile>", "").Trim
                     vehFilePath = Directory.GetFiles(vehBase, vehFile, SearchOption.AllDirectories)(0)
                 End If
                 If line.Contains("<UpgradeCode>") Then
-                    upgradeCode = line.Replace("<UpgradeCode>", "").Replace("</UpgradeCode>", "")
+                    upgradeCode = line.Replace("<UpgradeCode>", "").Replace("</UpgradeCode>", "").Trim
                     Exit For
                 End If
             End If
-            If line.Contains("<Name>" & cbDrivers.SelectedItem) Then
+            If line.Contains("<Name>" & cbDrivers.SelectedItem & "</Name>") Then
                 driversFolder = True
             End If
         Next
@@ -385,12 +390,14 @@ Public Class Form1
             End If
             If line2.ToLower.Contains("description=") Then
                 desc = line2.Trim.Replace("""", "").Replace("Description=", "").Replace("description=", "").Replace("DESCRIPTION=", "")
-                Exit For
+                If upgradeSection <> "" Then Exit For
             End If
         Next
 
         ' Fill in treeview
         tvXMLUpgrades.Nodes.Clear()
+        tbDebug.Text = desc
+        If upgradeSection = "" Then Exit Sub
         level = 0
 
         Dim man As String = My.Computer.FileSystem.ReadAllText(upgradeSection)
@@ -422,7 +429,6 @@ Public Class Form1
         ' Scan Upgrades
         For Each n As TreeNode In tvXMLUpgrades.Nodes
             i -= Convert.ToString(n.Nodes.Count - 1, 2).Length
-            tbDebug.Text = desc
             n.Nodes(Convert.ToInt32(upgradeCodes.Substring(i, Convert.ToString(n.Nodes.Count - 1, 2).Length), 2)).ForeColor = Drawing.Color.Red
         Next
 

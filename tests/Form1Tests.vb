@@ -71,16 +71,19 @@ Public Class Form1Tests
     End Sub
 
     ' The tree merges the repeated Tyres type, skips its repeated Soft level and the commented
-    ' out Slick level.
+    ' out Slick level. A car with no Upgrades line shows an empty tree.
     <Fact>
     Public Sub Job4_CarUpgradesTreeWithPickedLevelsRed()
         form.tbUpgradeCode.Text = "09000000 00000000"
         OpenCar("Sample League", "Zeta GT")
         Assert.Equal("Engine[Stock,Stage 1,Stage 2] Tyres[Soft,Hard,Wet] Paint[Plain]", Tree(form.tvUpgrades))
         Assert.Equal("Stage 1,Wet,Plain", Reds(form.tvUpgrades))
+        OpenCar("Classic Cup", "Roadster")
+        Assert.Empty(form.tvUpgrades.Nodes)
     End Sub
 
-    ' Engine takes bits 0-1, the merged three-level Tyres bits 2-3, one-level Paint bit 4.
+    ' Engine takes bits 0-1, the merged three-level Tyres bits 2-3, one-level Paint bit 4. A
+    ' code that is not hex marks nothing.
     <Fact>
     Public Sub Job5_CodeEntryRemarksLevels()
         OpenCar("Sample League", "Zeta GT")
@@ -88,6 +91,10 @@ Public Class Form1Tests
         Assert.Equal("Stage 1,Wet,Plain", Reds(form.tvUpgrades))
         form.tbUpgradeCode.Text = "06"
         Assert.Equal("Stage 2,Hard,Plain", Reds(form.tvUpgrades))
+        form.tbUpgradeCode.Text = "G6"
+        Assert.Equal("", Reds(form.tvUpgrades))
+        OpenCar("Sample League", "Zeta GT")
+        Assert.Equal("", Reds(form.tvUpgrades))
     End Sub
 
     <Fact>
@@ -126,6 +133,9 @@ Public Class Form1Tests
         OpenResults("classic_results.xml")
         Assert.Equal("Coupe", form.tbDebug.Text)
         Assert.Equal("Sequential", Reds(form.tvXMLUpgrades))
+        form.cbDrivers.SelectedIndex = 1
+        Assert.Equal("Roadster", form.tbDebug.Text)
+        Assert.Empty(form.tvXMLUpgrades.Nodes)
     End Sub
 
     <Fact>
