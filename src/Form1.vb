@@ -25,7 +25,7 @@ Public Class Form1
 
     Public Sub read()
         Dim car As String
-        Dim tempRFM As Boolean
+        Dim vehiclesDirFound As Boolean
 
         Dim lvi As ListViewItem
 
@@ -48,7 +48,7 @@ Public Class Form1
         car = ""
 
         For Each rfmF As String In Directory.GetFiles(rfmPath, "*.rfm", SearchOption.AllDirectories)
-            tempRFM = False
+            vehiclesDirFound = False
             lvi = New ListViewItem
 
             Dim rFModFile As String = My.Computer.FileSystem.ReadAllText(rfmF)
@@ -61,7 +61,7 @@ Public Class Form1
                 End If
 
                 If ln.ToLower.Contains("vehiclesdir") Then
-                    tempRFM = True
+                    vehiclesDirFound = True
                     lvi.Tag = Path.Combine(rfPath, ln.Split("=")(1).Trim.Replace("//", ";").Split(";")(0))
                 End If
 
@@ -69,7 +69,7 @@ Public Class Form1
 
             ' A mod file with no VehiclesDir line falls back to the vehicles folder plus the rfm
             ' file name without its extension.
-            If Not tempRFM Then
+            If Not vehiclesDirFound Then
                 lvi.Tag = Path.Combine(vehPath, (My.Computer.FileSystem.GetFileInfo(rfmF).Name.ToLower.Replace(".rfm", "")))
             End If
             lvMods.Items.Add(lvi)
@@ -126,8 +126,8 @@ Public Class Form1
 
 
         Dim sect As Integer
-        Dim sblk As Integer
-        Dim ic As Integer
+        Dim typeIndex As Integer
+        Dim levelIndex As Integer
 
         Dim fileUpgradeSection As String = ""
 
@@ -151,24 +151,24 @@ Public Class Form1
         If fileUpgradeSection = "" Then Exit Sub
         sect = 0
 
-        Dim man As String = My.Computer.FileSystem.ReadAllText(fileUpgradeSection)
-        For Each line As String In man.Split(ChrW(13))
-            Dim result As Boolean = False
-            Dim level As Boolean = False
+        Dim upgradesIni As String = My.Computer.FileSystem.ReadAllText(fileUpgradeSection)
+        For Each line As String In upgradesIni.Split(ChrW(13))
+            Dim typeFound As Boolean = False
+            Dim levelFound As Boolean = False
             ' Comment lines are skipped after Trim, which also strips the leading LF left by the
             ' CR split.
             If line.Trim.StartsWith("//") Then Continue For
             If line.ToLower.Contains("upgradetype=") Then
-                For sblk = 0 To tvUpgrades.Nodes.Count - 1
+                For typeIndex = 0 To tvUpgrades.Nodes.Count - 1
                     ' A repeated UpgradeType name reuses its existing node, so its levels join
                     ' that node and it takes only one bit field.
-                    If tvUpgrades.Nodes(sblk).Text = line.Replace("UpgradeType=", "").Replace("upgradetype=", "").Replace("UPGRADETYPE=", "").Replace("""", "").Trim Then
-                        sect = sblk
-                        result = True
+                    If tvUpgrades.Nodes(typeIndex).Text = line.Replace("UpgradeType=", "").Replace("upgradetype=", "").Replace("UPGRADETYPE=", "").Replace("""", "").Trim Then
+                        sect = typeIndex
+                        typeFound = True
                         Exit For
                     End If
                 Next
-                If Not result Then
+                If Not typeFound Then
                     tvUpgrades.Nodes.Add(line.Replace("UpgradeType=", "").Replace("upgradetype=", "").Replace("UPGRADETYPE=", "").Replace("""", "").Trim)
                     sect = tvUpgrades.Nodes.Count - 1
                 End If
@@ -176,13 +176,13 @@ Public Class Form1
             If line.ToLower.Contains("upgradelevel=") Then
                 ' A level name already present under the current type is skipped and does not add
                 ' another index.
-                For ic = 0 To tvUpgrades.Nodes(sect).Nodes.Count - 1
-                    If tvUpgrades.Nodes(sect).Nodes(ic).Text = line.Replace("UpgradeLevel=", "").Replace("UPGRADELEVEL=", "").Replace("""", "").Replace("upgradelevel=", "").Trim Then
-                        level = True
+                For levelIndex = 0 To tvUpgrades.Nodes(sect).Nodes.Count - 1
+                    If tvUpgrades.Nodes(sect).Nodes(levelIndex).Text = line.Replace("UpgradeLevel=", "").Replace("UPGRADELEVEL=", "").Replace("""", "").Replace("upgradelevel=", "").Trim Then
+                        levelFound = True
                         Exit For
                     End If
                 Next
-                If Not level Then
+                If Not levelFound Then
                     tvUpgrades.Nodes(sect).Nodes.Add(line.Replace("UpgradeLevel=", "").Replace("UPGRADELEVEL=", "").Replace("""", "").Replace("upgradelevel=", "").Trim)
                 End If
             End If
@@ -353,7 +353,7 @@ Public Class Form1
     End Sub
 
     Private Sub cbDrivers_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbDrivers.SelectedIndexChanged
-        Dim driversFolder As Boolean = False
+        Dim driverFound As Boolean = False
         Dim level As Integer
         Dim line As String, line2 As String
         Dim vehFile As String = ""
@@ -365,7 +365,7 @@ Public Class Form1
         Dim desc$ = ""
 
         For Each line In xmlResults.Split(ChrW(10))
-            If driversFolder Then
+            If driverFound Then
                 ' Only the first VehFile and UpgradeCode after the selected driver's <Name> line
                 ' are used. The scan stops at the UpgradeCode.
                 If line.Contains("VehFile") Then
@@ -378,7 +378,7 @@ Public Class Form1
                 End If
             End If
             If line.Contains("<Name>" & cbDrivers.SelectedItem & "</Name>") Then
-                driversFolder = True
+                driverFound = True
             End If
         Next
 
@@ -400,8 +400,8 @@ Public Class Form1
         If upgradeSection = "" Then Exit Sub
         level = 0
 
-        Dim man As String = My.Computer.FileSystem.ReadAllText(upgradeSection)
-        For Each line3 As String In man.Split(ChrW(13))
+        Dim upgradesIni As String = My.Computer.FileSystem.ReadAllText(upgradeSection)
+        For Each line3 As String In upgradesIni.Split(ChrW(13))
             If line3.Trim.StartsWith("//") Then Continue For
             If line3.ToLower.Contains("upgradetype=") Then
                 ' Repeated names are not merged here, unlike the manual tab. Every UpgradeType
@@ -433,7 +433,7 @@ Public Class Form1
         Next
 
         tvXMLUpgrades.ExpandAll()
-        driversFolder = False
+        driverFound = False
     End Sub
 
 End Class
