@@ -34,7 +34,7 @@ Public Class Form1
         Dim config As String = My.Computer.FileSystem.ReadAllText(rfPath & "\config.ini")
         ' Lines are split on CR only, so each keeps a leading LF. Contains and Trim still match,
         ' but the key is lowercased and the path value is therefore lowercase too.
-        For Each line As String In config.Split(ChrW(13))
+        For Each line As String In config.Split(vbCr)
             If line.ToLower.Contains("gamesdir") Then
                 rfmPath = rfPath & "\" & line.ToLower.Replace("gamesdir=", "").Trim
             End If
@@ -53,7 +53,7 @@ Public Class Form1
 
             Dim rFModFile As String = My.Computer.FileSystem.ReadAllText(rfmF)
 
-            For Each ln As String In rFModFile.Split(ChrW(13))
+            For Each ln As String In rFModFile.Split(vbCr)
                 If ln.ToLower.Contains("mod name") Then
                     ' The value after "=" is cut at the first "//" or ";" so trailing comments are
                     ' dropped.
@@ -103,7 +103,7 @@ Public Class Form1
             name = ""
             category = ""
 
-            For Each line As String In My.Computer.FileSystem.ReadAllText(filename).Split(ChrW(13))
+            For Each line As String In My.Computer.FileSystem.ReadAllText(filename).Split(vbCr)
                 If line.ToLower.Contains("description") Then
                     name = line.Split("=")(1).Trim.Replace("//", ";").Split(";")(0).Replace("""", "")
                 End If
@@ -135,12 +135,12 @@ Public Class Form1
 
         ' Get the ini file we need
 
-        For Each line As String In My.Computer.FileSystem.ReadAllText(CType(lvCars.SelectedItems(0).Tag, String)).Split(ChrW(13))
+        For Each line As String In My.Computer.FileSystem.ReadAllText(CType(lvCars.SelectedItems(0).Tag, String)).Split(vbCr)
             If line.ToLower.Contains("upgrades=") Then
                 ' Only the part before the first "." is kept and ".ini" is appended. The first
                 ' match anywhere under the vehicles folder is used, and a later Upgrades line
                 ' overrides an earlier one.
-                fileUpgradeSection = Directory.GetFiles(vehPath, line.Replace("Upgrades=", "").Replace("upgrades=", "").Replace("UPGRADES=", "").Trim.Split(".")(0) & ".ini".Trim, SearchOption.AllDirectories)(0)
+                fileUpgradeSection = Directory.GetFiles(vehPath, line.Replace("Upgrades=", "").Replace("upgrades=", "").Replace("UPGRADES=", "").Trim.Split(".")(0) & ".ini", SearchOption.AllDirectories)(0)
             End If
 
         Next
@@ -152,7 +152,7 @@ Public Class Form1
         sect = 0
 
         Dim upgradesIni As String = My.Computer.FileSystem.ReadAllText(fileUpgradeSection)
-        For Each line As String In upgradesIni.Split(ChrW(13))
+        For Each line As String In upgradesIni.Split(vbCr)
             Dim typeFound As Boolean = False
             Dim levelFound As Boolean = False
             ' Comment lines are skipped after Trim, which also strips the leading LF left by the
@@ -309,7 +309,7 @@ Public Class Form1
 
         ' The results file is split on LF, so Trim is needed to drop any CR. The last <Mod> line
         ' wins.
-        For Each line In xmlResults.Split(ChrW(10))
+        For Each line In xmlResults.Split(vbLf)
             If line.Contains("<Mod>") Then
                 rfm = line.Replace("<Mod>", "").Replace("</Mod>", "").Trim
             End If
@@ -319,8 +319,8 @@ Public Class Form1
             End If
         Next
 
-        If My.Computer.FileSystem.FileExists(rfPath & "\rFm" & "\" & rfm) Then
-            readRfm(rfPath & "\rFm" & "\" & rfm)
+        If My.Computer.FileSystem.FileExists(rfPath & "\rFm\" & rfm) Then
+            readRfm(rfPath & "\rFm\" & rfm)
         Else
             MsgBox("Unable to locate mod (" & rfm.Replace(".rfm", "") & ") for this results file. Select another results file.")
             Exit Sub
@@ -337,7 +337,7 @@ Public Class Form1
         Dim success = False
         ' Find vehicle base directory for mod
 
-        For Each l As String In rfmFile.Split(ChrW(13))
+        For Each l As String In rfmFile.Split(vbCr)
             If l.ToLower.Contains("vehiclesdir") Then
                 vehBase = rfPath & "\" & l.Replace("VehiclesDir=", "").Replace("vehiclesdir=", "").Replace("VEHICLESDIR=", "").Trim
                 success = True
@@ -364,7 +364,7 @@ Public Class Form1
         Dim upgradeCodes As String
         Dim desc$ = ""
 
-        For Each line In xmlResults.Split(ChrW(10))
+        For Each line In xmlResults.Split(vbLf)
             If driverFound Then
                 ' Only the first VehFile and UpgradeCode after the selected driver's <Name> line
                 ' are used. The scan stops at the UpgradeCode.
@@ -384,9 +384,9 @@ Public Class Form1
 
         ' Find car's upgrade file
         upgradeSection = ""
-        For Each line2 In My.Computer.FileSystem.ReadAllText(vehFilePath).Split(ChrW(13))
+        For Each line2 In My.Computer.FileSystem.ReadAllText(vehFilePath).Split(vbCr)
             If line2.ToLower.Contains("upgrades=") Then
-                upgradeSection = Directory.GetFiles(vehBase, line2.Replace("upgrades=", "").Replace("Upgrades=", "").Trim.Split(".")(0) & ".ini".Trim, SearchOption.AllDirectories)(0)
+                upgradeSection = Directory.GetFiles(vehBase, line2.Replace("upgrades=", "").Replace("Upgrades=", "").Trim.Split(".")(0) & ".ini", SearchOption.AllDirectories)(0)
             End If
             If line2.ToLower.Contains("description=") Then
                 desc = line2.Trim.Replace("""", "").Replace("Description=", "").Replace("description=", "").Replace("DESCRIPTION=", "")
@@ -401,7 +401,7 @@ Public Class Form1
         level = 0
 
         Dim upgradesIni As String = My.Computer.FileSystem.ReadAllText(upgradeSection)
-        For Each line3 As String In upgradesIni.Split(ChrW(13))
+        For Each line3 As String In upgradesIni.Split(vbCr)
             If line3.Trim.StartsWith("//") Then Continue For
             If line3.ToLower.Contains("upgradetype=") Then
                 ' Repeated names are not merged here, unlike the manual tab. Every UpgradeType
