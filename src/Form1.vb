@@ -24,7 +24,6 @@ Public Class Form1
     End Sub
 
     Public Sub read()
-        Dim car As String
         Dim vehiclesDirFound As Boolean
 
         Dim lvi As ListViewItem
@@ -44,8 +43,6 @@ Public Class Form1
             End If
         Next
 
-
-        car = ""
 
         For Each rfmF As String In Directory.GetFiles(rfmPath, "*.rfm", SearchOption.AllDirectories)
             vehiclesDirFound = False
@@ -354,7 +351,6 @@ Public Class Form1
 
     Private Sub cbDrivers_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbDrivers.SelectedIndexChanged
         Dim driverFound As Boolean = False
-        Dim level As Integer
         Dim line As String, line2 As String
         Dim vehFile As String = ""
         Dim vehFilePath As String = ""
@@ -398,7 +394,6 @@ Public Class Form1
         tvXMLUpgrades.Nodes.Clear()
         tbDebug.Text = desc
         If upgradeSection = "" Then Exit Sub
-        level = 0
 
         Dim upgradesIni As String = My.Computer.FileSystem.ReadAllText(upgradeSection)
         For Each line3 As String In upgradesIni.Split(vbCr)
@@ -433,7 +428,6 @@ Public Class Form1
         Next
 
         tvXMLUpgrades.ExpandAll()
-        driverFound = False
     End Sub
 
 End Class
